@@ -66,9 +66,10 @@ Public Class Hirakana
             strRegex = strPattern & "|" & strRegex
         End If
 
-        ' One-character input always takes the fixed-length check, whatever intFixation is.
+        ' One-character input always takes the fixed-length check for exactly its one character,
+        ' whatever intFixation and intMaximum are.
         If intLen = 1 Then
-            Call ChkRegexFix(strSearch, strRegex, intMaximum, intResult, strMessage)
+            Call ChkRegexFix(strSearch, strRegex, intLen, intResult, strMessage)
         Else
             If intFixation = 0 Then
                 Call ChkRegexFix(strSearch, strRegex, intMaximum, intResult, strMessage)
@@ -196,6 +197,8 @@ Public Class Hirakana
     ''' <remarks>.NET Framework 4.0 最新更新日 [2012年 7月10日]</remarks>
     Private Sub ChkLen(ByVal intLen As Integer, ByRef intFixation As Integer, ByRef intMaximum As Integer, _
                         ByRef intResult As Integer, ByRef strMessage As String)
+        ' Each call starts from 0, so a result left over from an earlier call is never reported.
+        intResult = 0
         ' Zero length is checked before the other parameters, so an empty input always reports
         ' 4400.
         If intLen = 0 Then
