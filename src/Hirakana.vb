@@ -142,7 +142,8 @@ Public Class Hirakana
         Try
             ' The length quantifier uses intMaximum after ChkLen has resolved it. For an input of
             ' 4 characters with maximum 0, this becomes {4}.
-            If System.Text.RegularExpressions.Regex.IsMatch(strSearch, "[" & "|" & strRegex & "|" & "]{" & intMaximum & "}") Then
+            ' The bars only separate the ranges, so -[|] takes the bar character itself out of the class.
+            If System.Text.RegularExpressions.Regex.IsMatch(strSearch, "[" & "|" & strRegex & "|" & "-[|]]{" & intMaximum & "}") Then
                 intResult = 0 : strMessage = "正常"
             Else
                 intResult = 4410 : strMessage = "正規表現のチェックで条件に合わない文字を検出しました。"
@@ -167,9 +168,9 @@ Public Class Hirakana
         ' below.
         Dim mc As System.Text.RegularExpressions.Match = Nothing
         Try
-            If System.Text.RegularExpressions.Regex.IsMatch(strSearch, "[" & "|" & strRegex & "|" & "]{1," & intMaximum & "}") Then
+            If System.Text.RegularExpressions.Regex.IsMatch(strSearch, "[" & "|" & strRegex & "|" & "-[|]]{1," & intMaximum & "}") Then
                 intResult = 0 : strMessage = "正常"
-                mc = System.Text.RegularExpressions.Regex.Match(strSearch, "[" & "|" & strRegex & "|" & "]{1," & intMaximum & "}")
+                mc = System.Text.RegularExpressions.Regex.Match(strSearch, "[" & "|" & strRegex & "|" & "-[|]]{1," & intMaximum & "}")
             Else
                 intResult = 4410 : strMessage = "正規表現のチェックで条件に合わない文字を検出しました。"
             End If
