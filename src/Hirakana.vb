@@ -9,7 +9,7 @@ Public Class Hirakana
     ''' </summary>
     Protected UniHiragana As String = "\u3040-\u309F" 'ひらがな
     Protected UniKatakana As String = "\u30A0-\u30FF" 'カタカナ
-    Protected UniKigou As String = "\uFF00-\uFFEF"    '全角記号（全角ホラー）
+    Protected UniKigou As String = "\uFF00-\uFFEF"    '全角記号（全角フォーム）
     Protected UniKanji As String = "\u4E00-\u9FBF"    '漢字
     ''' <summary>
     ''' This is overwritten on every IsMatch call, and it holds the length of the latest input.
@@ -92,7 +92,7 @@ Public Class Hirakana
                 strPattern = UniHiragana
             Case 1 'Katakana/カタカナのユニコード 30A0-30FF
                 strPattern = UniKatakana
-            Case 2 'Kigou/記号　全角ホラー相当 FF00-FFEF
+            Case 2 'Kigou/記号　全角フォーム相当 FF00-FFEF
                 strPattern = UniKigou
             Case 3 'Kanji/CJK 漢字のユニコード 4E00-9FBF
                 strPattern = UniKanji
